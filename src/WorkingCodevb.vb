@@ -208,6 +208,10 @@ Module WorkingCodevb
 
         msLogFileName = sTempDir.Remove(i, j) & "\BrilaLia.log"
     End Sub
+    Enum eLevelType
+        etInfo = 1
+        etError = 3
+    End Enum
     Sub AddLine(Line As String, Type As Integer)
         '0 - No type
         '1 - Info
@@ -260,7 +264,7 @@ Module WorkingCodevb
         Dim sMonth As String
         Dim sYear As String
 
-        sDay = Day(sDate)
+        sDay = Microsoft.VisualBasic.Day(sDate)
         sMonth = Month(sDate)
         sYear = Year(sDate)
 
