@@ -20,7 +20,7 @@ Public Class PopupTests
                     Dim r As Rectangle = Screen.PrimaryScreen.WorkingArea
                     aShown.Add({oPopup.Text, oPopup.lblText.Text, oPopup.Location = New Point(r.Width - oPopup.Width, r.Height - oPopup.Height),
                                 oPopup.picInfo.Visible, oPopup.picWarning.Visible, oPopup.lnklblURL.Visible, oPopup.btnDescription.Visible})
-                    oPopup.btnOK.PerformClick()
+                    ClickOK(oPopup)
                 End Sub)
         Assert.Equal({"Ralrato Service update", "Version 2.1.0 of Ralrato Service is available.", True, True, False, True, True}, aShown(0))
         Assert.Equal({"Ralrato Reporting licence expired", "The licence of Ralrato Reporting for Example Company has expired.",
@@ -81,17 +81,15 @@ Public Class PopupTests
 
     <Fact>
     Sub DownloadThatCannotStartIsLogged()
-        Dim aLog As List(Of String) = Messages(RunMain(Sub(oForm)
-                                                           If TypeOf oForm Is frmPopup Then
-                                                               CType(oForm, frmPopup).lnklblURL.Text = "no address"
-                                                               ClickLink(oForm)
-                                                               ' The failed download leaves OK disabled.
-                                                               oForm.Close()
-                                                           Else
-                                                               oForm.Close()
-                                                           End If
-                                                       End Sub))
-        Assert.Contains(aLog, Function(s) s.StartsWith("Error in Download new version: no address error: "))
+        Dim sLog As String = RunMain(Sub(oForm)
+                                         If TypeOf oForm Is frmPopup Then
+                                             CType(oForm, frmPopup).lnklblURL.Text = "no address"
+                                             ClickLink(oForm)
+                                         End If
+                                         ' The file dialog is cancelled; the failed download leaves the popup's OK disabled.
+                                         oForm.Close()
+                                     End Sub)
+        Assert.Contains(Messages(sLog), Function(s) s.StartsWith("Error in Download new version: no address error: "))
     End Sub
 
     Private Shared Sub ClickLink(oPopup As frmPopup)
