@@ -193,8 +193,9 @@ Module WorkingCodevb
         End Try
     End Sub
     Private Sub FindTempDirectory()
-        ' GetTempFileName creates a zero-byte temp file; only its folder is kept.
+        ' GetTempFileName creates a zero-byte temp file; only its folder is kept, so the file is deleted.
         Dim sTempDir As String = My.Computer.FileSystem.GetTempFileName
+        My.Computer.FileSystem.DeleteFile(sTempDir)
         Dim sChar = ""
         Dim i As Int32 = sTempDir.Length
         Dim j As Int32

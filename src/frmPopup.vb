@@ -20,9 +20,9 @@ Public Class frmPopup
             Dim r As Rectangle = Screen.PrimaryScreen.WorkingArea
 
             ' Places the form flush with the working area's bottom-right corner. For example, a
-            ' 1920x1040 working area and a 478x280 form give (1442, 760).
-            Dim x As Integer = r.Width - Me.Width
-            Dim y As Integer = r.Height - Me.Height
+            ' 1920x1040 working area at the origin and a 478x280 form give (1442, 760).
+            Dim x As Integer = r.Right - Me.Width
+            Dim y As Integer = r.Bottom - Me.Height
 
             Me.Location = New Point(x, y)
         Catch ex As Exception
@@ -49,9 +49,10 @@ Public Class frmPopup
             Dim tnPos As Integer = tsToFile.LastIndexOf("/")
             tsToFile = System.IO.Path.GetFileName(tsToFile.Substring(tnPos + 1))
             loSaveFileDialog.FileName = tsToFile
-            ' If the dialog is cancelled, the download still runs to the suggested bare file name.
             If loSaveFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 tsToFile = loSaveFileDialog.FileName
+            Else
+                Exit Sub
             End If
 
             prgBar.Visible = True
@@ -60,11 +61,13 @@ Public Class frmPopup
             AddHandler moWebClient.DownloadFileCompleted, AddressOf OnDownloadComplete
             moWebClient.DownloadFileAsync(New Uri(tsFromURL), tsToFile)
 
-            Me.Cursor = Cursors.Default
             Me.lblText.Text = "Downloading..."
-            Me.btnOK.Enabled = True
         Catch ex As Exception
             AddLine("Error in Download new version: " & tsFromURL & " error: " & ex.Message, eLevelType.etError)
+        Finally
+            Me.Cursor = Cursors.Default
+            Me.btnOK.Enabled = True
+            loSaveFileDialog.Dispose()
         End Try
 
     End Sub
@@ -76,7 +79,8 @@ Public Class frmPopup
     Private Sub OnDownloadComplete(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
         prgBar.Visible = False
         Me.prgBar.Value = 0
-        Me.lblText.Text = "Download complete."
+        Me.lblText.Text = If(e.Error Is Nothing, "Download complete.", "Download failed.")
+        CType(sender, WebClient).Dispose()
     End Sub
 
     Private Sub btnDescription_Click(sender As Object, e As EventArgs) Handles btnDescription.Click

@@ -18,7 +18,7 @@ Public Class PopupTests
         RunMain(Sub(oForm)
                     Dim oPopup As frmPopup = oForm
                     Dim r As Rectangle = Screen.PrimaryScreen.WorkingArea
-                    aShown.Add({oPopup.Text, oPopup.lblText.Text, oPopup.Location = New Point(r.Width - oPopup.Width, r.Height - oPopup.Height),
+                    aShown.Add({oPopup.Text, oPopup.lblText.Text, oPopup.Location = New Point(r.Right - oPopup.Width, r.Bottom - oPopup.Height),
                                 oPopup.picInfo.Visible, oPopup.picWarning.Visible, oPopup.lnklblURL.Visible, oPopup.btnDescription.Visible})
                     ClickOK(oPopup)
                 End Sub)
@@ -69,9 +69,7 @@ Public Class PopupTests
                         aSeen.Add(oPopup.prgBar.Visible)
                         ClickOK(oPopup)
                     Else
-                        ' The file dialog, with the URL's last part suggested as the file name.
-                        oForm.Controls.OfType(Of ComboBox).Single(Function(c) c.Text = "RalratoService-2.1.0.txt").Text = sTarget
-                        oForm.Controls.OfType(Of Button).Single(Function(c) c.Text = "Save").PerformClick()
+                        SaveAs(oForm, "RalratoService-2.1.0.txt", sTarget)
                     End If
                 End Sub)
         Assert.Equal({"Downloading...", True, False}, aSeen)
@@ -80,16 +78,63 @@ Public Class PopupTests
     End Sub
 
     <Fact>
-    Sub DownloadThatCannotStartIsLogged()
+    Sub CancelledFileDialogStartsNoDownload()
+        Dim sShown As String = ""
+        RunMain(Sub(oForm)
+                    If TypeOf oForm Is frmPopup Then
+                        ClickLink(oForm)
+                        sShown = CType(oForm, frmPopup).lblText.Text
+                        ClickOK(oForm)
+                    Else
+                        oForm.Controls.OfType(Of Button).Single(Function(c) c.Text = "Cancel").PerformClick()
+                    End If
+                End Sub)
+        Assert.Equal("Version 2.1.0 of Ralrato Service is available.", sShown)
+    End Sub
+
+    <Fact>
+    Sub DownloadThatCannotStartIsLoggedAndOkStillCloses()
+        Dim bDefaultCursor As Boolean
         Dim sLog As String = RunMain(Sub(oForm)
                                          If TypeOf oForm Is frmPopup Then
                                              CType(oForm, frmPopup).lnklblURL.Text = "no address"
                                              ClickLink(oForm)
+                                             bDefaultCursor = oForm.Cursor Is Cursors.Default
+                                             ClickOK(oForm)
+                                         Else
+                                             SaveAs(oForm, "no address", Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()))
                                          End If
-                                         ' The file dialog is cancelled; the failed download leaves the popup's OK disabled.
-                                         oForm.Close()
                                      End Sub)
-        Assert.Contains(Messages(sLog), Function(s) s.StartsWith("Error in Download new version: no address error: "))
+        Dim aLog As List(Of String) = Messages(sLog)
+        Dim nError As Integer = aLog.FindIndex(Function(s) s.StartsWith("Error in Download new version: no address error: "))
+        Assert.Equal("Popup read", aLog(nError + 1))
+        Assert.True(bDefaultCursor)
+    End Sub
+
+    <Fact>
+    Sub DownloadThatFailsIsShownAsFailed()
+        Dim sShown As String = ""
+        RunMain(Sub(oForm)
+                    If TypeOf oForm Is frmPopup Then
+                        Dim oPopup As frmPopup = oForm
+                        oPopup.lnklblURL.Text = ServiceUrl & "downloads/missing.txt"
+                        ClickLink(oPopup)
+                        Do While oPopup.lblText.Text = "Downloading..."
+                            Application.DoEvents()
+                        Loop
+                        sShown = oPopup.lblText.Text
+                        ClickOK(oPopup)
+                    Else
+                        SaveAs(oForm, "missing.txt", Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()))
+                    End If
+                End Sub)
+        Assert.Equal("Download failed.", sShown)
+    End Sub
+
+    ' Answers the file dialog, which suggests the URL's last part as the file name.
+    Private Shared Sub SaveAs(oDialog As Form, sSuggested As String, sTarget As String)
+        oDialog.Controls.OfType(Of ComboBox).Single(Function(c) c.Text = sSuggested).Text = sTarget
+        oDialog.Controls.OfType(Of Button).Single(Function(c) c.Text = "Save").PerformClick()
     End Sub
 
     Private Shared Sub ClickLink(oPopup As frmPopup)
