@@ -40,7 +40,7 @@ Module WorkingCodevb
         ' version check only if that left gbRenewal True.
         Do Until i = 3
             msProduct = aProduct(i)
-            AddLine("Product: " & msProduct, 1)
+            AddLine("Product: " & msProduct, eLevelType.etInfo)
             If RegKeyExists() Then
                 If i > 0 Then GetRenewalText()
                 If gbRenewal = True Or i = 0 Then GetVersionText()
@@ -48,7 +48,7 @@ Module WorkingCodevb
             i += 1
         Loop
 
-        AddLine("Application complete", 1)
+        AddLine("Application complete", eLevelType.etInfo)
     End Sub
     Private Function RegKeyExists() As Boolean
         Try
@@ -67,11 +67,11 @@ Module WorkingCodevb
         Dim oESReturnInfo As New ES_ReturnInfo
         Try
             Dim sCompanyName As String = Registry.LocalMachine.OpenSubKey("Software\Ralrato\" & msProduct, False).GetValue("CompanyName")
-            AddLine("CompanyName: " & sCompanyName, 1)
+            AddLine("CompanyName: " & sCompanyName, eLevelType.etInfo)
             oCompanyInput.CompanyName = sCompanyName
             Dim sLicenseKey As String = Registry.LocalMachine.OpenSubKey("Software\Ralrato\" & msProduct, False).GetValue("LicenseKey")
             ' The key itself is never logged. A missing or empty value logs as blank.
-            AddLine("LicenseKey: " & If(String.IsNullOrEmpty(sLicenseKey), "", "********"), 1)
+            AddLine("LicenseKey: " & If(String.IsNullOrEmpty(sLicenseKey), "", "********"), eLevelType.etInfo)
             oCompanyInput.LK = sLicenseKey
             oCompanyInput.Product = msProduct
 
@@ -80,7 +80,7 @@ Module WorkingCodevb
             gsText = oESReturnInfo.Text
             gsTitle = oESReturnInfo.Title
 
-            AddLine("Renewal Info: " & gsText, 1)
+            AddLine("Renewal Info: " & gsText, eLevelType.etInfo)
 
             ' The match is case-sensitive and needs the trailing period. If the service returns no
             ' text, Contains throws and the catch logs it, so no popup appears.
@@ -107,7 +107,7 @@ Module WorkingCodevb
                 frmPopup.ShowDialog()
             End If
         Catch ex As Exception
-            AddLine("Error in GetRenewalText: " & ex.Message, 3)
+            AddLine("Error in GetRenewalText: " & ex.Message, eLevelType.etError)
         End Try
 
     End Sub
@@ -118,11 +118,11 @@ Module WorkingCodevb
             Dim regKeySoftware As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Ralrato\" & msProduct, False)
 
             Dim sVersion As String = regKeySoftware.GetValue("Version")
-            AddLine("Current installed Version: " & sVersion, 1)
+            AddLine("Current installed Version: " & sVersion, eLevelType.etInfo)
             oVersionInfo.Version = sVersion
             oVersionInfo.Product = msProduct
             Dim sRingCode As String = regKeySoftware.GetValue("RingCode")
-            AddLine("Current installed Ring: " & sRingCode, 1)
+            AddLine("Current installed Ring: " & sRingCode, eLevelType.etInfo)
 
             oVersionInfo.RingCode = sRingCode
 
@@ -133,9 +133,9 @@ Module WorkingCodevb
             gsURL = oESReturnInfo.URL
             gsDescription = oESReturnInfo.Description
 
-            AddLine("Version Info: " & gsText, 1)
-            AddLine("Description: " & gsDescription, 1)
-            AddLine("DownloadURL: " & gsURL, 1)
+            AddLine("Version Info: " & gsText, eLevelType.etInfo)
+            AddLine("Description: " & gsDescription, eLevelType.etInfo)
+            AddLine("DownloadURL: " & gsURL, eLevelType.etInfo)
 
             If gsText <> "" Then
                 ' Set before the dialog opens, so it stays True even if the form throws.
@@ -147,7 +147,7 @@ Module WorkingCodevb
                 frmPopup.ShowDialog()
             End If
         Catch ex As Exception
-            AddLine("Error in GetVersionText: " & ex.Message, 3)
+            AddLine("Error in GetVersionText: " & ex.Message, eLevelType.etError)
         End Try
 
     End Sub
@@ -163,23 +163,23 @@ Module WorkingCodevb
                 regSecurityOrganisation = regSecurityOrganisation.OpenSubKey("SOFTWARE\Ralrato\Ralrato Reporting")
             End If
             msDir = regSecurityOrganisation.GetValue("Reports")
-            AddLine("Directory: " & msDir, 1)
+            AddLine("Directory: " & msDir, eLevelType.etInfo)
         Catch ex As Exception
-            AddLine("Error in GetDirectoryPath: " & ex.Message, 3)
+            AddLine("Error in GetDirectoryPath: " & ex.Message, eLevelType.etError)
         End Try
     End Sub
     Sub GetLogFilePath()
         FindTempDirectory()
     End Sub
     Sub AddIntroToLogFile()
-        AddLine("::::::::::::::::::::::::::::::::::", 1)
-        AddLine("Ralrato Popup", 1)
-        AddLine("Version: " & msVersion, 1)
-        AddLine("Ralrato Inc.", 1)
-        AddLine(" ", 1)
-        AddLine("Date: " & Date.Now, 1)
-        AddLine(" ", 1)
-        AddLine("::::::::::::::::::::::::::::::::::", 1)
+        AddLine("::::::::::::::::::::::::::::::::::", eLevelType.etInfo)
+        AddLine("Ralrato Popup", eLevelType.etInfo)
+        AddLine("Version: " & msVersion, eLevelType.etInfo)
+        AddLine("Ralrato Inc.", eLevelType.etInfo)
+        AddLine(" ", eLevelType.etInfo)
+        AddLine("Date: " & Date.Now, eLevelType.etInfo)
+        AddLine(" ", eLevelType.etInfo)
+        AddLine("::::::::::::::::::::::::::::::::::", eLevelType.etInfo)
     End Sub
     Private Sub CheckForDirectoryAccess()
         Try
@@ -188,8 +188,8 @@ Module WorkingCodevb
             TempFile.Close()
         Catch ex As Exception
             FindTempDirectory()
-            AddLine(" ", 1)
-            AddLine("Current User does not have permissions to Local SMS Path.", 1)
+            AddLine(" ", eLevelType.etInfo)
+            AddLine("Current User does not have permissions to Local SMS Path.", eLevelType.etInfo)
         End Try
     End Sub
     Private Sub FindTempDirectory()

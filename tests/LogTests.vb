@@ -26,8 +26,8 @@ Public Class LogTests
     Sub AddLineMovesTheLogAsideOnceItPassesTwoMillionBytes()
         WorkingCodevb.GetLogFilePath()
         File.WriteAllText(LogFile, New String("x"c, 2000000))
-        WorkingCodevb.AddLine("last of the old log", 1)
-        WorkingCodevb.AddLine("first of the new log", 1)
+        WorkingCodevb.AddLine("last of the old log", eLevelType.etInfo)
+        WorkingCodevb.AddLine("first of the new log", eLevelType.etInfo)
         Assert.Equal({"first of the new log"}, Messages(File.ReadAllText(LogFile)))
         Assert.Equal({"last of the old log"}, Messages(File.ReadAllText("/\BrilaLia.lo_")))
     End Sub
