@@ -251,8 +251,8 @@ Module WorkingCodevb
             'replace the last character of the file name with _, then delete the old copy
             CurrentLogFilename = CurrentLogFilename.Remove(CurrentLogFilename.Length - 1) + "_"
 
-            Dim lfAddText As New IO.FileInfo(CurrentLogFilename)
-            lfAddText.Delete()
+            Dim OldLogFile As New IO.FileInfo(CurrentLogFilename)
+            OldLogFile.Delete()
 
             'move and overwrite the old file
             Dim CurrentLogFile As New IO.FileInfo(msLogFileName)
